@@ -4,7 +4,7 @@ Public Class ChatController
     ''' </summary>
     Dim rc As New RenderController
     Dim apppath As String = Application.StartupPath & "\"
-    Dim config As String = apppath & "Config\"
+    Dim config As String = apppath & "config\"
     ''' <summary>
     ''' Output Random Sentence from the given SentenceFileName (File will be read from Config folder)
     ''' </summary>
@@ -26,10 +26,9 @@ Public Class ChatController
             Dim sArray As String() = TotalSentence.ToString.Split("}")
             Dim counter = 0
             Dim rn As New Random
-            ' Picks 1 to Length-1, so element 0, the text before the first "}", is never returned.
-            ' Example: "{a}{b}" splits into "{a", "{b" and "", so index 1 or 2 is chosen, and 2
-            ' yields an empty string.
-            Dim rndoutput As Integer = rn.Next(1, sArray.Length)
+            ' Picks 0 to Length-2, so every sentence can come and the text after the last "}" never
+            ' does. Example: "{a}{b}" splits into "{a", "{b" and "", so index 0 or 1 is chosen.
+            Dim rndoutput As Integer = rn.Next(0, sArray.Length - 1)
 
             For Each sentence In sArray
                 If counter < rndoutput Then
@@ -68,7 +67,7 @@ Public Class ChatController
         Dim splitted() As String = selectedSentence.Split("|")
         ' Commands run in file order, so a delay pauses between the texts and expressions around
         ' it.
-        For Each command In splitted
+        For Each command As String In splitted
             DebugWindow.log("Chat Controller Applied CMD: " & command)
             If command.Contains("interface=") Then
 

@@ -4,15 +4,15 @@ Public Class DebugWindow
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Commands match exactly and case-sensitively; anything else only gets cleared.
         If TextBox2.Text = "TestReadConfig" Then
-            Dim temp As String = arc.ReadConfig(Application.StartupPath & "\Config\", "Test")
+            Dim temp As String = arc.ReadConfig(Application.StartupPath & "\config\", "test")
             ' VB's = treats an empty string as Nothing, so an empty value also reports READ ERROR.
             If temp = Nothing Then
                 TextBox1.AppendText("READ ERROR")
             Else
-                TextBox1.AppendText(arc.ReadConfig(Application.StartupPath & "\Config\", "Test"))
+                TextBox1.AppendText(arc.ReadConfig(Application.StartupPath & "\config\", "test"))
             End If
         ElseIf TextBox2.Text = "TestWriteConfig" Then
-            arc.WriteConfig(Application.StartupPath & "\Config\", "test", "You are Welcome.")
+            arc.WriteConfig(Application.StartupPath & "\config\", "test", "You are Welcome.")
         ElseIf TextBox2.Text = "c1535" Then
 
         End If

@@ -16,7 +16,7 @@ Public Class SyncBox
         Timer1.Enabled = False
         Timer1.Interval = 600000 'Min
         
-        SyncStart("E:\Music\", "\\media-server.example\pc\User-PC\Musics\")
+        SyncStart(rc.ReadConfig("syncbox.source"), rc.ReadConfig("syncbox.target"))
 
 
     End Sub

@@ -136,7 +136,7 @@ Public Class ghost
     Public Sub ApplyLastLayer()
         On Error Resume Next
         Dim aconfig As ArConfig = New ArConfig
-        Dim configloc As String = Application.StartupPath & "\Config\"
+        Dim configloc As String = Application.StartupPath & "\config\"
         Dim render As New RenderController
 
         ' A stored "surface3" gives 3. If the conversion fails, On Error Resume Next skips the

@@ -13,11 +13,11 @@ Public Class RenderController
         ' The ghost folder is tried first, then its inf subfolder. If neither has the file, the
         ' shared TR.png is used, so a missing image never stops a render.
         If My.Computer.FileSystem.FileExists(ghostlocation & name & ".png") Then
-            myresult = Image.FromFile(ghostlocation & name & ".png")
+            myresult = Image.FromFile((ghostlocation & name & ".png").Replace("\", "/"))
         ElseIf My.Computer.FileSystem.FileExists(ghostlocation & "\inf\" & name & ".png") Then
-            myresult = Image.FromFile(ghostlocation & "\inf\" & name & ".png")
+            myresult = Image.FromFile((ghostlocation & "\inf\" & name & ".png").Replace("\", "/"))
         Else
-            myresult = Image.FromFile(Application.StartupPath & "\ghost\" & "TR.png")
+            myresult = Image.FromFile((Application.StartupPath & "\ghost\" & "TR.png").Replace("\", "/"))
 
         End If
         Return myresult
