@@ -10,7 +10,7 @@ Imports System.Threading
 Friend Module UI
     Private ReadOnly work As New Concurrent.BlockingCollection(Of Action)
     Private uiThread As Thread
-    Private ReadOnly serverFolder As String = Path.Combine(Path.GetTempPath(), "aroz_server_files")
+    Friend ReadOnly ServerFiles As String = Path.Combine(Path.GetTempPath(), "aroz_server_files")
 
     ReadOnly Property Forms As ArOZ_Omega.My.MyProject.MyForms
         Get
@@ -18,15 +18,9 @@ Friend Module UI
         End Get
     End Property
 
-    ReadOnly Property ServerFiles As String
-        Get
-            Return serverFolder
-        End Get
-    End Property
-
     Sub Run(body As Action)
         If uiThread Is Nothing Then
-            Server.Start(serverFolder)
+            Server.Start(ServerFiles)
             uiThread = New Thread(Sub()
                                       Application.SetUnhandledExceptionMode(UnhandledExceptionMode.ThrowException)
                                       SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
@@ -93,7 +87,7 @@ Friend Module UI
     Private ReadOnly kept As New Dictionary(Of String, Byte())
 
     ''' <summary>
-    ''' Remembers a file of the program's folder (or that it is missing) so Restore can put it back.
+    ''' Remembers a file (or that it is missing) so that Restore puts it back after the test.
     ''' </summary>
     Function Keep(file As String) As String
         ReleaseFiles()
