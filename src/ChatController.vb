@@ -22,6 +22,7 @@ Public Class ChatController
                 ' its line breaks are lost.
                 TotalSentence.Append(newline)
             End While
+            f.Close()
             ' Each "}" ends one sentence; the leading "{" stays until RandomChat removes it.
             Dim sArray As String() = TotalSentence.ToString.Split("}")
             Dim counter = 0

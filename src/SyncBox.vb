@@ -16,7 +16,14 @@ Public Class SyncBox
         Timer1.Enabled = False
         Timer1.Interval = 600000 'Min
         
-        SyncStart(rc.ReadConfig("syncbox.source"), rc.ReadConfig("syncbox.target"))
+        Try
+            SyncStart(rc.ReadConfig("syncbox.source"), rc.ReadConfig("syncbox.target"))
+        Catch ex As IOException
+            ' A missing folder, an offline share or a locked file ends this pass. The timer is
+            ' started again, so the sync is tried once more after the interval.
+            Label2.Text = Label2.Text & vbNewLine & ex.Message
+            Timer1.Enabled = True
+        End Try
 
 
     End Sub

@@ -135,10 +135,12 @@ Public Class TCPComm
             End If
             If (utf8EndMessage = "->Aborted.") Then
                 TextBox4.AppendText("File->Client: Transfer aborted." & vbCrLf)
+                Button4.Text = "Get File"
                 pleaseNewLine = True
             End If
             If (utf8EndMessage = "<-Aborted.") Then
                 TextBox4.AppendText("File->Server: Transfer aborted." & vbCrLf)
+                Button3.Text = "Send File"
                 pleaseNewLine = True
             End If
             If (utf8EndMessage.Length > 4) Then
@@ -196,6 +198,9 @@ Public Class TCPComm
                 Button4.Text = "Cancel"
                 If (_Clientf.isClientRunning()) Then
                     _Clientf.GetFile(TextBox5.Text.Trim())
+                Else
+                    ' Nothing was requested, so no reply will end the wait below.
+                    Button4.Text = "Get File"
                 End If
                 System.Threading.Thread.Sleep(200)
                 ' Application.DoEvents lets the marshalled UpdateUI run. Without it the UI thread
@@ -238,7 +243,7 @@ Public Class TCPComm
                 TextBox6.Text = p
 
                 ' The button text doubles as the transfer state. UpdateUI resets it when it gets
-                ' "<-Done".
+                ' "<-Done" or "<-Aborted.", and SendFile when nothing could be sent.
                 Button3.Text = "Sending"
                 SendFile()
                 System.Threading.Thread.Sleep(200)
@@ -300,6 +305,9 @@ Public Class TCPComm
         If (_Clientf.isClientRunning()) Then
             ' Line breaks pasted with the path are stripped before sending.
             _Clientf.SendFile(TextBox6.Text.Replace(vbCrLf, ""))
+        Else
+            ' Nothing was sent, so no reply will end the wait in the queue loops.
+            Button3.Text = "Send File"
         End If
     End Sub
 

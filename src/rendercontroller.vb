@@ -32,9 +32,17 @@ Public Class RenderController
         g.DrawImage(layer1, l1x, l1y)
         g.DrawImage(layer2, l2x, l2y)
         g.DrawImage(layer3, l3x, l3y)
+        g.Dispose()
+        background.Dispose()
+        layer1.Dispose()
+        layer2.Dispose()
+        layer3.Dispose()
 
+        ' The old picture is freed once the new one is in place.
+        Dim oldimage As Image = ghost.BackgroundImage
         ghost.BackgroundImage = Nothing
         ghost.BackgroundImage = bmpTemp
+        If oldimage IsNot Nothing Then oldimage.Dispose()
         ghost.Refresh()
     End Sub
 
@@ -44,6 +52,9 @@ Public Class RenderController
         ' Every layer is stretched to the same 228x355 canvas, so all layers line up when drawn at
         ' 0,0.
         g.DrawImage(bitmapToResize, 0, 0, 228, 355)
+        g.Dispose()
+        ' Every caller passes a freshly loaded image and keeps only the resized copy.
+        bitmapToResize.Dispose()
         Return bmpTemp
     End Function
 

@@ -32,6 +32,8 @@ Public Class ChatTests
                     Thread.Sleep(15) ' Random is seeded from the clock
                 Next
                 Assert.True(seen.SetEquals({"{a", "{b"}), String.Join(",", seen))
+                ' Each read closes the bank, so it can be rewritten at once.
+                File.Open(Path.Combine(Application.StartupPath, "config", "chat.aro"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
             End Sub)
     End Sub
 

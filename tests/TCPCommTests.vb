@@ -50,22 +50,30 @@ Public Class TCPCommTests
     End Sub
 
     <Fact>
-    Sub AnUnreachableServerShowsAnErrorThenReconnectConnects()
+    Sub AnUnreachableServerShowsAnErrorFileButtonsEndThenReconnectConnects()
         Run(Sub()
                 SetConfig("tcpcommip", "127.0.0.2")
-                Dim shown As Boolean = False
-                OnDialog(Sub(box)
-                             shown = True
-                             box.Close()
-                         End Sub)
-                Dim panel As TCPComm = Forms.TCPComm
-                panel.Show()
-                Assert.True(shown)
-                Assert.DoesNotContain("Connected!", panel.TextBox4.Text)
-                panel.TextBox8.Text = "127.0.0.1"
-                panel.Button6.PerformClick()
-                Assert.Contains("Connected!", panel.TextBox4.Text)
-                panel.Close()
+                Dim open As Func(Of TCPComm) = Function()
+                                                   Dim shown As Boolean = False
+                                                   OnDialog(Sub(box)
+                                                                shown = True
+                                                                box.Close()
+                                                            End Sub)
+                                                   Dim panel As TCPComm = Forms.TCPComm
+                                                   panel.Show()
+                                                   Assert.True(shown)
+                                                   Assert.DoesNotContain("Connected!", panel.TextBox4.Text)
+                                                   panel.TextBox7.Text = TempFile("one.txt", {1}) & "|"
+                                                   Return panel
+                                               End Function
+                ' With no file client running, Send File and Get File send nothing and still end.
+                Assert.True(ClickEnds(open().Button3))
+                Assert.True(ClickEnds(open().Button4))
+                Dim last As TCPComm = open()
+                last.TextBox8.Text = "127.0.0.1"
+                last.Button6.PerformClick()
+                Assert.Contains("Connected!", last.TextBox4.Text)
+                last.Close()
             End Sub)
     End Sub
 
@@ -130,6 +138,33 @@ Public Class TCPCommTests
                 panel.TextBox7.Text = "missing.txt|"
                 panel.Button4.PerformClick()
                 Assert.Equal("ERROR", caption)
+
+                ' Reconnect during a transfer aborts it, and the queue goes on with the next file.
+                File.WriteAllBytes(uploaded, New Byte(50000000) {})
+                File.WriteAllText(Keep(Path.Combine(ServerFiles, "fetch.txt")), "from server")
+                Dim fetched As String = Keep(Path.Combine(Application.StartupPath, "downloads", "fetch.txt"))
+                Dim one As String = Keep(Path.Combine(ServerFiles, "one.txt"))
+                For Each transfer In {"Sending: large.bin", "Receiving: large.bin"}
+                    panel = OpenPanel()
+                    Dim reconnecting As Boolean = False
+                    AddHandler panel.TextBox4.TextChanged, Sub()
+                                                               If panel.TextBox4.Text.Contains(transfer) AndAlso Not reconnecting Then
+                                                                   reconnecting = True
+                                                                   panel.BeginInvoke(New Action(AddressOf panel.Button6.PerformClick))
+                                                               End If
+                                                           End Sub
+                    If transfer.StartsWith("Sending") Then
+                        panel.TextBox7.Text = TempFile("large.bin", New Byte(50000000) {}) & "|" & TempFile("one.txt", {1}) & "|"
+                        Assert.True(ClickEnds(panel.Button3))
+                        Assert.Contains("File->Server: Transfer aborted.", panel.TextBox4.Text)
+                        Assert.Equal({1}, File.ReadAllBytes(one))
+                    Else
+                        panel.TextBox7.Text = "large.bin|fetch.txt|"
+                        Assert.True(ClickEnds(panel.Button4))
+                        Assert.Contains("File->Client: Transfer aborted.", panel.TextBox4.Text)
+                        Assert.Equal("from server", File.ReadAllText(fetched))
+                    End If
+                Next
             End Sub)
     End Sub
 
@@ -144,8 +179,15 @@ Public Class TCPCommTests
                     File.WriteAllText(source & name, name)
                 Next
                 File.WriteAllText(target & "old.mp3", "old")
-                SetConfig("syncbox.source", source)
                 SetConfig("syncbox.target", target)
+                ' A missing folder ends the pass and the timer stays on to try again.
+                SetConfig("syncbox.source", source & "missing/")
+                Dim failed As SyncBox = Forms.SyncBox
+                failed.Show()
+                Assert.True(Pump(Function() failed.Timer1.Interval = 600000, 15))
+                Assert.True(failed.Timer1.Enabled)
+                failed.Close()
+                SetConfig("syncbox.source", source)
                 Dim panel As TCPComm = Forms.TCPComm
                 Dim box As SyncBox = Forms.SyncBox
                 box.Show()

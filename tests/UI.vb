@@ -84,31 +84,39 @@ Friend Module UI
         watcher.Start()
     End Sub
 
+    ''' <summary>
+    ''' Clicks a TCP panel button whose click waits until its text comes back. True when the click
+    ''' ended within the time; else the text is put back so that it can end.
+    ''' </summary>
+    Function ClickEnds(button As Button, Optional seconds As Double = 15) As Boolean
+        Dim text As String = button.Text
+        Dim watchdog As New Windows.Forms.Timer With {.Interval = CInt(seconds * 1000)}
+        AddHandler watchdog.Tick, Sub()
+                                      watchdog.Stop()
+                                      button.Text = text
+                                  End Sub
+        watchdog.Start()
+        button.PerformClick()
+        Dim ended As Boolean = watchdog.Enabled
+        watchdog.Stop()
+        Return ended
+    End Function
+
     Private ReadOnly kept As New Dictionary(Of String, Byte())
 
     ''' <summary>
     ''' Remembers a file (or that it is missing) so that Restore puts it back after the test.
     ''' </summary>
     Function Keep(file As String) As String
-        ReleaseFiles()
         If Not kept.ContainsKey(file) Then kept(file) = If(IO.File.Exists(file), IO.File.ReadAllBytes(file), Nothing)
         Return file
     End Function
 
     Sub Restore()
-        ReleaseFiles()
         For Each entry In kept
             If entry.Value Is Nothing Then File.Delete(entry.Key) Else File.WriteAllBytes(entry.Key, entry.Value)
         Next
         kept.Clear()
-    End Sub
-
-    ''' <summary>
-    ''' The program leaves the sentence bank open until its reader is collected.
-    ''' </summary>
-    Private Sub ReleaseFiles()
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
     End Sub
 
     Sub SetConfig(item As String, value As String)
