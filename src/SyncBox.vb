@@ -31,18 +31,18 @@ Public Class SyncBox
 
     Private Sub SyncStart(ByVal filedir As String, ByVal syncto As String)
         Dim di As New IO.DirectoryInfo(filedir)
-        Dim diar1 As IO.FileInfo() = di.GetFiles()
-        Dim dra As IO.FileInfo
+        Dim sourceFiles As IO.FileInfo() = di.GetFiles()
+        Dim sourceFile As IO.FileInfo
 
 
-        For Each dra In diar1
+        For Each sourceFile In sourceFiles
             ' Only the top folder is scanned. The match is on ".mp4" anywhere in the name.
-            If dra.Name.ToString.Contains(".mp4") Then
+            If sourceFile.Name.ToString.Contains(".mp4") Then
                 ' A file is skipped when an .mp3 with the same base name already exists at the
                 ' destination. Otherwise the .mp4 is copied, overwriting any earlier copy.
-                If Not My.Computer.FileSystem.FileExists(syncto & dra.Name.ToString.Replace(".mp4", ".mp3")) Then
-                    Label2.Text = "Now Processing" & vbNewLine & dra.Name.ToString
-                    My.Computer.FileSystem.CopyFile(filedir & dra.Name.ToString, syncto & dra.Name.ToString, True)
+                If Not My.Computer.FileSystem.FileExists(syncto & sourceFile.Name.ToString.Replace(".mp4", ".mp3")) Then
+                    Label2.Text = "Now Processing" & vbNewLine & sourceFile.Name.ToString
+                    My.Computer.FileSystem.CopyFile(filedir & sourceFile.Name.ToString, syncto & sourceFile.Name.ToString, True)
                     Application.DoEvents()
                 End If
                 Application.DoEvents()

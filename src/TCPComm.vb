@@ -10,7 +10,7 @@ Public Class TCPComm
     Dim TargetID As String = ""
     Dim nextfile As Boolean = True
     Dim nextdir As String = ""
-    Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub TCPComm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim AConfig = New ArConfig
         Dim ConfigFolder As String = Application.StartupPath & "\config\"
         TextBox8.Text = AConfig.ReadConfig(ConfigFolder, "tcpcommip").ToString.Trim
@@ -23,7 +23,7 @@ Public Class TCPComm
         _Clientf.Connect(TextBox8.Text.Trim(), 1011)
     End Sub
 
-    Private Sub Form2_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub TCPComm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Client.Disconnect()
         '懶人版P2P通訊	
         _Clientf.StopRunning()

@@ -17,7 +17,7 @@ Public Class ghost
     ''' Read once when the form is constructed, so later edits to the setting are not seen until the
     ''' form is recreated.
     ''' </summary>
-    Dim ghostallignment As String = ReadConfig("ghost.alignmenttodesktop")
+    Dim ghostalignment As String = ReadConfig("ghost.alignmenttodesktop")
     Public clothid As Integer = 0
     Public clothid2 As Integer = 0
     Public expressid As Integer = 0
@@ -26,7 +26,7 @@ Public Class ghost
     Dim rc As New RenderController
 
 
-    Private Sub Form1_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
+    Private Sub ghost_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Left Then
             IsFormBeingDragged = True
             MouseDownX = e.X
@@ -34,18 +34,18 @@ Public Class ghost
         End If
     End Sub
 
-    Private Sub Form1_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
+    Private Sub ghost_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Left Then
             IsFormBeingDragged = False
         End If
     End Sub
 
-    Private Sub Form1_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
+    Private Sub ghost_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
         If IsFormBeingDragged Then
             Dim temp As Point = New Point
             ' "fixed" ignores both axes, "toground" ignores only vertical movement, and any other
             ' value moves freely.
-            If ghostallignment = "fixed" Then
+            If ghostalignment = "fixed" Then
                 temp.X = Me.Location.X
             Else
                 ' e.X is relative to the form, so the offset from the grab point keeps the cursor
@@ -53,7 +53,7 @@ Public Class ghost
                 temp.X = Me.Location.X + (e.X - MouseDownX)
             End If
 
-            If ghostallignment = "toground" Or ghostallignment = "fixed" Then
+            If ghostalignment = "toground" Or ghostalignment = "fixed" Then
                 temp.Y = Me.Location.Y
             Else
                 temp.Y = Me.Location.Y + (e.Y - MouseDownY)
@@ -155,19 +155,19 @@ Public Class ghost
         Return aconfig.ReadConfig(configloc, item).ToString.Trim
     End Function
 
-    Public Function ReadAPI(aroname As String, apiReleativeDirectory As String, item As String)
+    Public Function ReadAPI(aroname As String, apiRelativeDirectory As String, item As String)
         Dim aconfig As ArConfig = New ArConfig
-        Dim configloc As String = Application.StartupPath & "\" & apiReleativeDirectory
+        Dim configloc As String = Application.StartupPath & "\" & apiRelativeDirectory
         Return aconfig.ReadAPI(aroname, configloc, item).ToString.Trim
     End Function
 
-    Public Sub WriteAPI(aroname As String, apiReleativeDirectory As String, item As String, newcontent As String)
+    Public Sub WriteAPI(aroname As String, apiRelativeDirectory As String, item As String, newcontent As String)
         Dim aconfig As ArConfig = New ArConfig
-        Dim configloc As String = Application.StartupPath & "\" & apiReleativeDirectory
+        Dim configloc As String = Application.StartupPath & "\" & apiRelativeDirectory
         aconfig.WriteAPI(aroname, configloc, item, newcontent)
     End Sub
 
-    Private Sub DropPanel_DragDrop(sender As Object, e As DragEventArgs) Handles Me.DragDrop
+    Private Sub ghost_DragDrop(sender As Object, e As DragEventArgs) Handles Me.DragDrop
         Dim droppedFiles() As String = e.Data.GetData(DataFormats.FileDrop)
         Dim fileaddr = New StringBuilder
 
@@ -183,7 +183,7 @@ Public Class ghost
         balloon.DisplayText("如要把這些檔案傳送到伺服器，按 Send File")
     End Sub
 
-    Private Sub DropPanel_DragEnter(sender As Object, e As DragEventArgs) Handles Me.DragEnter
+    Private Sub ghost_DragEnter(sender As Object, e As DragEventArgs) Handles Me.DragEnter
         ' Other drag data gets no effect, so DragDrop only receives file lists.
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.Copy
@@ -193,13 +193,13 @@ Public Class ghost
     Private Sub LocControl_Tick(sender As Object, e As EventArgs) Handles LocControl.Tick
         ' "free" leaves the window where it is. A value other than the three listed also gets no
         ' snapping.
-        If ghostallignment = "free" Then
+        If ghostalignment = "free" Then
 
-        ElseIf ghostallignment = "toground" Then
+        ElseIf ghostalignment = "toground" Then
             If Not Me.Top = screenHeight - Me.Height Then
                 Me.Top = screenHeight - Me.Height
             End If
-        ElseIf ghostallignment = "fixed" Then
+        ElseIf ghostalignment = "fixed" Then
             Me.Left = screenWidth - Me.Width
             Me.Top = screenHeight - Me.Height
         End If
