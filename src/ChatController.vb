@@ -37,7 +37,7 @@ Public Class ChatController
                 ElseIf counter = rndoutput Then
                     DebugWindow.log(counter)
                     DebugWindow.log(sentence)
-                    Return sentence.ToString 'If found your sentence. Return this.
+                    Return sentence 'If found your sentence. Return this.
                 End If
                 Application.DoEvents()
             Next
@@ -52,8 +52,7 @@ Public Class ChatController
     ''' <param name="SentenceBank">wake, sleep, talking</param>
     Function RandomChat(SentenceBank As String)
 
-        Dim selectedSentence As String = ""
-        selectedSentence = GetRandomSentence(SentenceBank)
+        Dim selectedSentence As String = GetRandomSentence(SentenceBank)
         If String.IsNullOrEmpty(selectedSentence) Then
             Return Nothing
         End If
@@ -117,7 +116,7 @@ Public Class ChatController
             Dim ac As New ArConfig
             Dim configfolder As String = Application.StartupPath & "\config\"
             ' Any failure, including a missing entry, returns Nothing.
-            Return ac.ReadConfig(configfolder, item).ToString.Trim
+            Return ac.ReadConfig(configfolder, item).Trim
         Catch ex As Exception
             Return Nothing
         End Try

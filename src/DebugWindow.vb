@@ -9,7 +9,7 @@ Public Class DebugWindow
             If temp = Nothing Then
                 TextBox1.AppendText("READ ERROR")
             Else
-                TextBox1.AppendText(arc.ReadConfig(Application.StartupPath & "\config\", "test"))
+                TextBox1.AppendText(temp)
             End If
         ElseIf TextBox2.Text = "TestWriteConfig" Then
             arc.WriteConfig(Application.StartupPath & "\config\", "test", "You are Welcome.")
@@ -22,7 +22,7 @@ Public Class DebugWindow
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim rd As New RenderController
-        rd.UpdateRender("1353", "1000", "2")
+        rd.UpdateRender(1353, 1000, 2)
     End Sub
 
     Public Sub log(ByVal msg As String)

@@ -37,12 +37,12 @@ Public Class SyncBox
 
         For Each sourceFile In sourceFiles
             ' Only the top folder is scanned. The match is on ".mp4" anywhere in the name.
-            If sourceFile.Name.ToString.Contains(".mp4") Then
+            If sourceFile.Name.Contains(".mp4") Then
                 ' A file is skipped when an .mp3 with the same base name already exists at the
                 ' destination. Otherwise the .mp4 is copied, overwriting any earlier copy.
-                If Not My.Computer.FileSystem.FileExists(syncto & sourceFile.Name.ToString.Replace(".mp4", ".mp3")) Then
-                    Label2.Text = "Now Processing" & vbNewLine & sourceFile.Name.ToString
-                    My.Computer.FileSystem.CopyFile(filedir & sourceFile.Name.ToString, syncto & sourceFile.Name.ToString, True)
+                If Not My.Computer.FileSystem.FileExists(syncto & sourceFile.Name.Replace(".mp4", ".mp3")) Then
+                    Label2.Text = "Now Processing" & vbNewLine & sourceFile.Name
+                    My.Computer.FileSystem.CopyFile(filedir & sourceFile.Name, syncto & sourceFile.Name, True)
                     Application.DoEvents()
                 End If
                 Application.DoEvents()

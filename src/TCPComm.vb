@@ -13,7 +13,7 @@ Public Class TCPComm
     Private Sub TCPComm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim AConfig = New ArConfig
         Dim ConfigFolder As String = Application.StartupPath & "\config\"
-        TextBox8.Text = AConfig.ReadConfig(ConfigFolder, "tcpcommip").ToString.Trim
+        TextBox8.Text = AConfig.ReadConfig(ConfigFolder, "tcpcommip").Trim
         TextBox2.Text = AConfig.ReadConfig(ConfigFolder, "name")
         Client = New ArOZ_Network.Client()
         ' Port 1010 carries text messages. The file client uses port 1011 on the same server
@@ -50,7 +50,7 @@ Public Class TCPComm
             ID = "Host"
         End If
         Dim str = ConvertFromAscii(Data)
-        balloon.DisplayText(ConvertFromAscii(Data))
+        balloon.DisplayText(str)
         TextBox4.AppendText(ID & ": " & str & vbCrLf)
         ' After AutoPopUp, the first message received closes the form.
         If autoclose = True Then
@@ -332,7 +332,6 @@ Public Class TCPComm
             Client.SendData(Convert2Ascii(TextBox1.Text), TargetID)
             TextBox1.Text = ""
             TextBox1.Focus()
-            TextBox1.Text = Nothing
         End If
     End Sub
 

@@ -59,7 +59,6 @@ Public Class ghost
                 temp.Y = Me.Location.Y + (e.Y - MouseDownY)
             End If
             Me.Location = temp
-            temp = Nothing
         End If
     End Sub
 
@@ -141,8 +140,8 @@ Public Class ghost
 
         ' A stored "surface3" gives 3. If the conversion fails, On Error Resume Next skips the
         ' line and the id stays 0.
-        Dim l1ID As Integer = (aconfig.ReadConfig(configloc, "currentl1").ToString.Replace("surface", ""))
-        Dim l2ID As Integer = (aconfig.ReadConfig(configloc, "currentl2").ToString.Replace("surface", ""))
+        Dim l1ID As Integer = aconfig.ReadConfig(configloc, "currentl1").Replace("surface", "")
+        Dim l2ID As Integer = aconfig.ReadConfig(configloc, "currentl2").Replace("surface", "")
         clothid = l1ID
         clothid2 = l2ID
         expressid = 0
@@ -152,13 +151,13 @@ Public Class ghost
     Public Function ReadConfig(item As String)
         Dim aconfig As ArConfig = New ArConfig
         Dim configloc As String = Application.StartupPath & "\config\"
-        Return aconfig.ReadConfig(configloc, item).ToString.Trim
+        Return aconfig.ReadConfig(configloc, item).Trim
     End Function
 
     Public Function ReadAPI(aroname As String, apiRelativeDirectory As String, item As String)
         Dim aconfig As ArConfig = New ArConfig
         Dim configloc As String = Application.StartupPath & "\" & apiRelativeDirectory
-        Return aconfig.ReadAPI(aroname, configloc, item).ToString.Trim
+        Return aconfig.ReadAPI(aroname, configloc, item).Trim
     End Function
 
     Public Sub WriteAPI(aroname As String, apiRelativeDirectory As String, item As String, newcontent As String)

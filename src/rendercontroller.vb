@@ -108,8 +108,7 @@ Public Class RenderController
         Try
             Dim ac As New ArConfig
             Dim settingfolder As String = Application.StartupPath & "\config\"
-            Dim contect As String = ac.ReadConfig(settingfolder, item).ToString.Trim
-            Return contect
+            Return ac.ReadConfig(settingfolder, item).Trim
         Catch ex As Exception
             ' Any read failure returns Nothing rather than throwing.
             Return Nothing
@@ -117,11 +116,11 @@ Public Class RenderController
 
     End Function
 
-    Sub delay(ByVal second As String)
+    Sub delay(ByVal seconds As Double)
         Dim i As Integer = 0
-        ' Waits in 10 ms steps and pumps messages so the UI stays responsive. For example, "2"
+        ' Waits in 10 ms steps and pumps messages so the UI stays responsive. For example, 2
         ' gives 2000 ms, which is 200 passes.
-        While i < second * 1000
+        While i < seconds * 1000
             i = i + 10
 
             System.Threading.Thread.Sleep(10)
